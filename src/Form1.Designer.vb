@@ -8,6 +8,8 @@ Partial Class Form1
         Try
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
+                ' Mono's NotifyIcon(IContainer) does not add itself to the container.
+                trybar.Dispose()
             End If
         Finally
             MyBase.Dispose(disposing)

@@ -143,14 +143,37 @@ Public Class Form1
         DisplayText("Exception received: " + data.dwException.ToString())
     End Sub
 
+    ''' <summary>
+    ''' Half the side, in degrees, of the box around the aircraft in which METAR stations are sought.
+    ''' </summary>
+    Const WeatherBox As Double = 1
+
+    ''' <summary>
+    ''' Looks up the METAR of the station nearest the aircraft and sets it, from its time group on,
+    ''' as the simulator's global weather.
+    ''' </summary>
+    Private Sub p3d_simconnect_OnRecvSimobjectDataBytype(ByVal sender As Microsoft.FlightSimulator.SimConnect.SimConnect, ByVal data As Microsoft.FlightSimulator.SimConnect.SIMCONNECT_RECV_SIMOBJECT_DATA_BYTYPE)
+        If data.dwRequestID = DataRequests.Request_1 Then
+            Dim pos As Struct1 = data.dwData(0)
+            Dim metar = getver.Get_xml_file(My.Settings.WeatherService + "?format=xml&bbox=" + rep(pos.latitude - WeatherBox) + "," + rep(pos.longitude - WeatherBox) + "," + rep(pos.latitude + WeatherBox) + "," + rep(pos.longitude + WeatherBox), "raw_text")
+            Dim report = Regex.Match(metar, "\b\d{6}Z\b.*")
+            If report.Success Then
+                Updateweater(report.Value)
+                DisplayText("Weather set: " + metar)
+            Else
+                DisplayText("No weather report: " + metar)
+            End If
+        End If
+    End Sub
+
     Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
         closeConnection()
         SetButtons(True, False, False)
     End Sub
 
-    Sub rep(ByVal s As String)
-        s.Replace(",", ".")
-    End Sub
+    Function rep(ByVal s As String) As String
+        Return s.Replace(",", ".")
+    End Function
 
     Private Sub closeConnection()
         If p3d_simconnect IsNot Nothing Then
