@@ -75,7 +75,11 @@ Namespace Microsoft.FlightSimulator.SimConnect
                 pending.Enqueue(reply)
             End SyncLock
             Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
-            window.BeginInvoke(Sub() wndProc.Invoke(window, {Message.Create(window.Handle, messageId, IntPtr.Zero, IntPtr.Zero)}))
+            Try
+                window.BeginInvoke(Sub() wndProc.Invoke(window, {Message.Create(window.Handle, messageId, IntPtr.Zero, IntPtr.Zero)}))
+            Catch ex As InvalidOperationException
+                ' The window is gone; like PostMessage, the post is lost.
+            End Try
         End Sub
 
         Public Sub ReceiveMessage()
@@ -108,7 +112,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
                 If pair.Length = 2 Then values(pair(0).Trim()) = pair(1).Trim()
             Next
             Dim id = Convert.ToInt32(DefineID)
-            Dim reply = Activator.CreateInstance(structs(id))
+            Dim reply As ValueType = Activator.CreateInstance(structs(id))
             Dim fields = structs(id).GetFields()
             Dim i = 0
             For Each datum In datums(id).Values
