@@ -36,6 +36,11 @@ Public Class RunningProgram
         ready.Wait(20000)
     End Sub
 
+    ''' <summary>Lines of a state file with the aircraft at the given position.</summary>
+    Public Shared Function Aircraft(latitude As String, longitude As String) As String()
+        Return {"Title=Test Aircraft", "Plane Latitude=" & latitude, "Plane Longitude=" & longitude, "Plane Altitude=5000"}
+    End Function
+
     ''' <summary>Sets a decimal comma, keeps test traffic on this machine and starts the METAR
     ''' stand-in at a free port.</summary>
     Private Shared Function StartWeather() As String
@@ -79,6 +84,12 @@ Public Class RunningProgram
             Thread.Sleep(50)
         Next
         Return shown
+    End Function
+
+    ''' <summary>Raises the connect timer's Tick and lets the simulator's open reply arrive.</summary>
+    Public Function Connect() As String
+        Tick(Form.ConnectSim)
+        Return Status("Connected")
     End Function
 
     Public Function Ended() As Boolean

@@ -5,7 +5,7 @@ Imports Xunit
 ''' <summary>The connection jobs against the simulator stand-in.</summary>
 Public Class SimulatorTests
 
-    Shared ReadOnly Aircraft As String() = {"Title=Test Aircraft", "Plane Latitude=41.2", "Plane Longitude=28.7", "Plane Altitude=5000"}
+    Shared ReadOnly Aircraft As String() = RunningProgram.Aircraft("41.2", "28.7")
 
     <Fact>
     Public Sub NoSimulatorFailsToConnectInPink()
@@ -19,8 +19,7 @@ Public Class SimulatorTests
     <Fact>
     Public Sub RunningSimulatorConnectsInBlueAndStartsRequesting()
         Using program As New RunningProgram(Aircraft)
-            program.Tick(program.Form.ConnectSim)
-            Assert.Equal("Connected to Prepar3D", program.Status("Connected"))
+            Assert.Equal("Connected to Prepar3D", program.Connect())
             program.Run(Sub()
                             Assert.Equal(MetroColorStyle.Blue, program.Form.Style)
                             Assert.False(program.Form.ConnectSim.Enabled)
@@ -32,22 +31,19 @@ Public Class SimulatorTests
     <Fact>
     Public Sub SimulatorExitClosesTheConnectionAndItReconnects()
         Using program As New RunningProgram(Aircraft)
-            program.Tick(program.Form.ConnectSim)
-            program.Status("Connected")
+            program.Connect()
             File.Delete(program.State)
             Assert.Equal("Connection Closed - P3D", program.Status("Connection Closed"))
             Assert.True(program.Run(Function() program.Form.ConnectSim.Enabled And Not program.Form.requestDatasim.Enabled))
             File.WriteAllLines(program.State, Aircraft)
-            program.Tick(program.Form.ConnectSim)
-            Assert.Equal("Connected to Prepar3D", program.Status("Connected"))
+            Assert.Equal("Connected to Prepar3D", program.Connect())
         End Using
     End Sub
 
     <Fact>
     Public Sub UnknownDatumIsReportedAsAnException()
         Using program As New RunningProgram(Aircraft.Take(3).ToArray())
-            program.Tick(program.Form.ConnectSim)
-            program.Status("Connected")
+            program.Connect()
             program.Tick(program.Form.requestDatasim, 151)
             Assert.Equal("Exception received: 7", program.Status("Exception"))
         End Using

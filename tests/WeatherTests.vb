@@ -6,12 +6,11 @@ Public Class WeatherTests
 
     <Fact>
     Public Sub NearestStationsReportBecomesTheGlobalWeather()
-        Using program As New RunningProgram("Title=Test Aircraft", "Plane Latitude=41.2", "Plane Longitude=28.7", "Plane Altitude=5000")
-            program.Tick(program.Form.ConnectSim)
-            program.Status("Connected")
+        Using program As New RunningProgram(RunningProgram.Aircraft("41.2", "28.7"))
+            program.Connect()
             program.Tick(program.Form.requestDatasim, 151)
             Assert.Equal("Weather set: LTFM 151950Z 03014KT CAVOK 07/02 Q1021 NOSIG", program.Status("Weather set"))
-            File.WriteAllLines(program.State, {"Title=Test Aircraft", "Plane Latitude=40.1", "Plane Longitude=33.1", "Plane Altitude=5000"})
+            File.WriteAllLines(program.State, RunningProgram.Aircraft("40.1", "33.1"))
             program.Tick(program.Form.requestDatasim, 150)
             program.Status("Weather set: LTAC")
             Assert.Equal({"WeatherSetObservation 5 GLOB 151950Z 03014KT CAVOK 07/02 Q1021 NOSIG", "WeatherSetModeGlobal",
@@ -22,9 +21,8 @@ Public Class WeatherTests
 
     <Fact>
     Public Sub NoReportNearTheAircraftSendsNoObservation()
-        Using program As New RunningProgram("Title=Test Aircraft", "Plane Latitude=0", "Plane Longitude=-30", "Plane Altitude=5000")
-            program.Tick(program.Form.ConnectSim)
-            program.Status("Connected")
+        Using program As New RunningProgram(RunningProgram.Aircraft("0", "-30"))
+            program.Connect()
             program.Tick(program.Form.requestDatasim, 151)
             Assert.Equal("No weather report: No raw_text found", program.Status("No weather report"))
             Assert.False(File.Exists(program.State & ".weather"))
