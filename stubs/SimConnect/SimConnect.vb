@@ -11,8 +11,8 @@ Imports System.Windows.Forms
 Namespace Microsoft.FlightSimulator.SimConnect
 
     Public Enum SIMCONNECT_DATATYPE
-        FLOAT64 = 4
-        STRING256 = 10
+        FLOAT64
+        STRING256
     End Enum
 
     Public Class SIMCONNECT_RECV
@@ -49,7 +49,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
         Private ReadOnly pending As New Queue(Of Action)
         Private ReadOnly datums As New Dictionary(Of Integer, SortedList(Of UInteger, String))
         Private ReadOnly structs As New Dictionary(Of Integer, Type)
-        Private quitWatch As Threading.Timer
+        Private ReadOnly quitWatch As Threading.Timer
 
         Public Sub New(szName As String, hWnd As IntPtr, UserEventWin32 As UInteger, hEventHandle As Threading.WaitHandle, ConfigIndex As UInteger)
             statePath = Environment.GetEnvironmentVariable("SIMCONNECT_STATE")
