@@ -13,7 +13,6 @@ Imports WeaterStation
 Public Class RunningProgram
     Implements IDisposable
 
-    Shared ReadOnly Weather As String = StartWeather()
     Public Form As Form1
     Public ReadOnly State As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly uiThread As Thread
@@ -43,7 +42,7 @@ Public Class RunningProgram
 
     ''' <summary>Sets a decimal comma, keeps test traffic on this machine and starts the METAR
     ''' stand-in at a free port.</summary>
-    Private Shared Function StartWeather() As String
+    Shared Sub New()
         Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
         Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:9")
         Environment.SetEnvironmentVariable("https_proxy", "http://127.0.0.1:9")
@@ -54,8 +53,7 @@ Public Class RunningProgram
         probe.Stop()
         Program.Start(prefix)
         Global.WeaterStation.My.MySettings.Default("WeatherService") = prefix & "api/data/metar"
-        Return prefix
-    End Function
+    End Sub
 
     Public Function Run(Of T)(work As Func(Of T)) As T
         Return CType(Form.Invoke(work), T)

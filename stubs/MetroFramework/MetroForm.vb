@@ -24,7 +24,6 @@ Namespace MetroFramework
 
             Private Shared ReadOnly StyleColors As Color() = {Color.DodgerBlue, Color.SeaGreen, Color.DeepPink, Color.Red}
             Private _style As MetroColorStyle
-            Private _resizable As Boolean = True
 
             Public Sub New()
                 SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer, True)
@@ -42,10 +41,9 @@ Namespace MetroFramework
 
             Public Property Resizable As Boolean
                 Get
-                    Return _resizable
+                    Return FormBorderStyle = FormBorderStyle.Sizable
                 End Get
                 Set(value As Boolean)
-                    _resizable = value
                     FormBorderStyle = If(value, FormBorderStyle.Sizable, FormBorderStyle.FixedSingle)
                 End Set
             End Property

@@ -37,6 +37,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
 
         ''' <summary>SimConnect's exception number for a name it does not recognise.</summary>
         Const EXCEPTION_NAME_UNRECOGNIZED As UInteger = 7
+        Shared ReadOnly WndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
 
         Public Event OnRecvOpen(sender As SimConnect, data As SIMCONNECT_RECV_OPEN)
         Public Event OnRecvQuit(sender As SimConnect, data As SIMCONNECT_RECV)
@@ -74,9 +75,8 @@ Namespace Microsoft.FlightSimulator.SimConnect
             SyncLock pending
                 pending.Enqueue(reply)
             End SyncLock
-            Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
             Try
-                window.BeginInvoke(Sub() wndProc.Invoke(window, {Message.Create(window.Handle, messageId, IntPtr.Zero, IntPtr.Zero)}))
+                window.BeginInvoke(Sub() WndProc.Invoke(window, {Message.Create(window.Handle, messageId, IntPtr.Zero, IntPtr.Zero)}))
             Catch ex As InvalidOperationException
                 ' The window is gone; like PostMessage, the post is lost.
             End Try

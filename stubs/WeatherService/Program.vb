@@ -14,7 +14,7 @@ Public Module Program
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Public Function Start(prefix As String) As HttpListener
+    Public Sub Start(prefix As String)
         Dim stations = File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "stations.txt")).Select(Function(l) l.Split({","c}, 4)).ToList()
         Dim listener As New HttpListener()
         listener.Prefixes.Add(prefix)
@@ -38,7 +38,6 @@ Public Module Program
             End Sub)
         serve.IsBackground = True
         serve.Start()
-        Return listener
-    End Function
+    End Sub
 
 End Module
