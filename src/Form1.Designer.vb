@@ -7,6 +7,7 @@ Partial Class Form1
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
             If disposing AndAlso components IsNot Nothing Then
+                closeConnection()
                 components.Dispose()
                 ' Mono's NotifyIcon(IContainer) does not add itself to the container.
                 trybar.Dispose()

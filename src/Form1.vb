@@ -177,7 +177,8 @@ Public Class Form1
 
     Private Sub closeConnection()
         If p3d_simconnect IsNot Nothing Then
-            ' With the object cleared, the connect timer builds a new one on its next tick.
+            ' With the object disposed and cleared, the connect timer builds a new one on its next tick.
+            p3d_simconnect.Dispose()
             p3d_simconnect = Nothing
             DisplayText("Connection Closed - P3D")
             SetButtons(True, False, False)
@@ -212,11 +213,12 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Closing is always cancelled here, so the exit items call Dispose after Close.
+    ''' Closing by the user is cancelled here, so the exit items call Dispose after Close. Other
+    ''' closes, such as a Windows shutdown or logoff, go on to FormClosed.
     ''' </summary>
     Private Sub Form1_Closing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         getver.Trymod(True)
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
     End Sub
 
     Private Sub ExitToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem1.Click

@@ -90,6 +90,16 @@ Public Class RunningProgram
         Return Status("Connected")
     End Function
 
+    ''' <summary>Whether no SimConnect object holds the simulator's state file open any more.</summary>
+    Public Function Released() As Boolean
+        Try
+            File.Open(State, FileMode.Open, FileAccess.Read, FileShare.None).Dispose()
+            Return True
+        Catch ex As IOException
+            Return False
+        End Try
+    End Function
+
     Public Function Ended() As Boolean
         Return uiThread.Join(10000)
     End Function

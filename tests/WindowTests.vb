@@ -37,16 +37,20 @@ Public Class WindowTests
             program.Run(Sub() program.Form.Close())
             Assert.False(program.Run(Function() program.Form.Visible Or program.Form.IsDisposed))
             Assert.False(program.Ended())
+            program.Run(Sub() Windows.Forms.Application.Exit())
+            Assert.True(program.Ended())
         End Using
     End Sub
 
     <Fact>
     Public Sub ExitEndsTheProgramAndRemovesTheTrayIcon()
-        Using program As New RunningProgram()
+        Using program As New RunningProgram("Title=A")
+            program.Tick(program.Form.ConnectSim)
             Dim tray = program.Form.trybar
             program.Run(Sub() program.Form.ExitToolStripMenuItem2.PerformClick())
             Assert.True(program.Ended())
             Assert.Null(tray.Icon)
+            Assert.True(program.Released())
         End Using
     End Sub
 
@@ -64,6 +68,7 @@ Public Class WindowTests
             program.Tick(program.Form.ConnectSim, 2)
             Assert.Equal("Connection Closed - P3D", program.Status("Connection Closed"))
             Assert.Equal(MetroFramework.MetroColorStyle.Red, program.Run(Function() program.Form.Style))
+            Assert.True(program.Released())
         End Using
     End Sub
 

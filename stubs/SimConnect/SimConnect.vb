@@ -2,7 +2,8 @@
 ' The simulator runs while the state file named by the SIMCONNECT_STATE environment variable
 ' exists; its lines "Name=value" give the simulation variables. Replies are queued and announced
 ' to the client's window under its message id, as the real library does; ReceiveMessage raises
-' them. Weather calls are appended as lines to the state file's path plus ".weather".
+' them. A connection holds the state file open until it is disposed, as the real one holds its
+' pipe to the simulator. Weather calls are appended as lines to the state file's path plus ".weather".
 Imports System.Globalization
 Imports System.IO
 Imports System.Reflection
@@ -34,6 +35,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
     End Class
 
     Public Class SimConnect
+        Implements IDisposable
 
         ''' <summary>SimConnect's exception number for a name it does not recognise.</summary>
         Const EXCEPTION_NAME_UNRECOGNIZED As UInteger = 7
@@ -51,12 +53,14 @@ Namespace Microsoft.FlightSimulator.SimConnect
         Private ReadOnly datums As New Dictionary(Of Integer, SortedList(Of UInteger, String))
         Private ReadOnly structs As New Dictionary(Of Integer, Type)
         Private ReadOnly quitWatch As Threading.Timer
+        Private ReadOnly connection As FileStream
 
         Public Sub New(szName As String, hWnd As IntPtr, UserEventWin32 As UInteger, hEventHandle As Threading.WaitHandle, ConfigIndex As UInteger)
             statePath = Environment.GetEnvironmentVariable("SIMCONNECT_STATE")
             If statePath Is Nothing OrElse Not File.Exists(statePath) Then
                 Throw New Global.System.Runtime.InteropServices.COMException("No simulator is running.")
             End If
+            connection = New FileStream(statePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete)
             window = Control.FromHandle(hWnd)
             messageId = CInt(UserEventWin32)
             Post(Sub() RaiseEvent OnRecvOpen(Me, New SIMCONNECT_RECV_OPEN()))
@@ -124,6 +128,11 @@ Namespace Microsoft.FlightSimulator.SimConnect
                 i += 1
             Next
             Post(Sub() RaiseEvent OnRecvSimobjectDataBytype(Me, New SIMCONNECT_RECV_SIMOBJECT_DATA_BYTYPE With {.dwRequestID = Convert.ToUInt32(RequestID), .dwData = {reply}}))
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            quitWatch.Dispose()
+            connection.Dispose()
         End Sub
 
         Public Sub WeatherSetObservation(Seconds As UInteger, szMETAR As String)
