@@ -226,7 +226,7 @@ Public Class Form1
         Dispose()
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem.Click
+    Private Sub CheckUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckUpdateToolStripMenuItem.Click
         Dim a = getver.Get_xml_file("https://raw.githubusercontent.com/MiteDex/FsxWeater/master/update.xml", "FILE")
 
 

@@ -57,7 +57,7 @@ Public Class WindowTests
     <Fact>
     Public Sub CheckUpdateShowsWhyUpdateXmlCannotBeRead()
         Using program As New RunningProgram()
-            program.Run(Sub() program.Form.ExitToolStripMenuItem.PerformClick())
+            program.Run(Sub() program.Form.CheckUpdateToolStripMenuItem.PerformClick())
             Assert.StartsWith("Could not read FILE: ", program.Run(Function() program.Form.tblb.Text))
         End Using
     End Sub
