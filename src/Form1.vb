@@ -103,7 +103,7 @@ Public Class Form1
 
 
     Sub Updateweater(ByVal str As String)
-        p3d_simconnect.WeatherSetObservation(5, "GLOB " + str.ToString)
+        p3d_simconnect.WeatherSetObservation(5, "GLOB " + str)
         p3d_simconnect.WeatherSetModeGlobal()
 
     End Sub
@@ -227,17 +227,11 @@ Public Class Form1
     End Sub
 
     Private Sub CheckUpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CheckUpdateToolStripMenuItem.Click
-        Dim a = getver.Get_xml_file("https://raw.githubusercontent.com/MiteDex/FsxWeater/master/update.xml", "FILE")
-
-
-        tblb.Text = a
+        tblb.Text = getver.Get_xml_file("https://raw.githubusercontent.com/MiteDex/FsxWeater/master/update.xml", "FILE")
     End Sub
 
     Private Sub UpdateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UpdateToolStripMenuItem.Click
-        Dim a = getver.Get_xml_file("https://raw.githubusercontent.com/MiteDex/FsxWeater/master/update.xml", "FILE")
-
-
-        tblb.Text = a
+        tblb.Text = getver.Get_xml_file("https://raw.githubusercontent.com/MiteDex/FsxWeater/master/update.xml", "FILE")
     End Sub
 
     Private Sub ExitToolStripMenuItem2_Click(sender As Object, e As EventArgs) Handles ExitToolStripMenuItem2.Click
