@@ -62,7 +62,7 @@ Namespace Microsoft.FlightSimulator.SimConnect
             End If
             connection = New FileStream(statePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite Or FileShare.Delete)
             window = Control.FromHandle(hWnd)
-            messageId = CInt(UserEventWin32)
+            messageId = UserEventWin32
             Post(Sub() RaiseEvent OnRecvOpen(Me, New SIMCONNECT_RECV_OPEN()))
             quitWatch = New Threading.Timer(AddressOf WatchQuit, Nothing, 1000, 1000)
         End Sub
